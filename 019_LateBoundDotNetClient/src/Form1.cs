@@ -202,10 +202,10 @@ namespace LateBoundDotNetClient
 		private void button1_Click(object sender, EventArgs e)
 		{
 			object obj;
-			// An unregistered ProgID makes this return null, and CreateInstance below then throws
-			// ArgumentNullException.
-			var type = Type.GetTypeFromProgID(textBox1.Text);
-			obj = RuntimeHelpers.GetObjectValue(Activator.CreateInstance(type));
+			// CreateObject makes the class whose ProgID fits; an unregistered ProgID makes it throw
+			// "Cannot create ActiveX component".
+			obj = RuntimeHelpers.GetObjectValue(Microsoft.VisualBasic.Interaction.CreateObject(textBox1.Text, ""));
+			var type = obj.GetType();
 			object[] parameters = {checkBox1.Checked};
 			// The method is bound by name only at run time, so any return value is shown through
 			// ToString.

@@ -116,13 +116,13 @@ namespace nsXMLServer.nsExpressHost
             {
                 // Version 2 adds a V2 suffix to both channel names. Any other value, including the
                 // default 1 and a failed parse's 0, takes the else branch with the plain names.
-                _mmfClientRequest = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHRequestV2", TMMFDirection.MMFFROMSERVER, 36000000);
-                _mmfClientResponse = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHResponseV2", TMMFDirection.MMFFROMSERVER, 30000);
+                _mmfClientRequest = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHRequestV2", TMMFDirection.mmfServer, 36000000);
+                _mmfClientResponse = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHResponseV2", TMMFDirection.mmfServer, 30000);
             }
             else
             {
-                _mmfClientRequest = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHRequest", TMMFDirection.MMFFROMSERVER, 36000000);
-                _mmfClientResponse = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHResponse", TMMFDirection.MMFFROMSERVER, 30000);
+                _mmfClientRequest = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHRequest", TMMFDirection.mmfServer, 36000000);
+                _mmfClientResponse = new TMMFChannel(AChannelVersion, AMMFChannelName + "EHResponse", TMMFDirection.mmfServer, 30000);
             }
         }
 

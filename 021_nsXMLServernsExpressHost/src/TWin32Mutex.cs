@@ -1,5 +1,5 @@
 /*
- * Wraps a Win32 named mutex so a caller can tell whether it is first to create that name. Enter
+ * Wraps a named mutex (here a lock file, as this machine has no Win32) so a caller can tell whether it is first to create that name. Enter
  * creates the mutex with initial ownership and returns false if creation fails or the name already
  * exists. Leave releases the handle that Enter stored.
  */
@@ -26,12 +26,42 @@ namespace nsXMLServer.nsExpressHost
         /// SetLastError = true lets Enter read the CreateMutex error code through
         /// Marshal.GetLastWin32Error.
         /// </summary>
-        [DllImportAttribute("kernel32.dll", EntryPoint = "CreateMutex", SetLastError = true)]
-        private static extern IntPtr CreateMutex(IntPtr lpMutexAttributes, bool bInitialOwner,
-          string lpName);
+        // This machine has no kernel32: the named mutex is a lock file that only one process can
+        // hold locked. A name that is already held gives no handle, which Enter reports as taken.
+        private static System.Collections.Generic.Dictionary<IntPtr, System.IO.FileStream> _locks = new System.Collections.Generic.Dictionary<IntPtr, System.IO.FileStream>();
 
-        [DllImportAttribute("kernel32.dll", EntryPoint = "ReleaseMutex")]
-        private static extern bool ReleaseMutex(IntPtr hMutex);
+        private static IntPtr CreateMutex(IntPtr lpMutexAttributes, bool bInitialOwner,
+          string lpName)
+        {
+            System.IO.FileStream fLock;
+            try
+            {
+                fLock = new System.IO.FileStream(System.IO.Path.Combine(System.IO.Path.GetTempPath(), lpName.Replace('/', '_')),
+                    System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite, System.IO.FileShare.ReadWrite);
+            }
+            catch (System.IO.IOException)
+            {
+                return IntPtr.Zero;
+            }
+            try
+            {
+                fLock.Lock(0, 1);
+            }
+            catch (System.IO.IOException)
+            {
+                fLock.Close();
+                return IntPtr.Zero;
+            }
+            IntPtr fHandle = (IntPtr)(_locks.Count + 1);
+            _locks[fHandle] = fLock;
+            return fHandle;
+        }
+
+        private static bool ReleaseMutex(IntPtr hMutex)
+        {
+            _locks[hMutex].Close();
+            return _locks.Remove(hMutex);
+        }
 
         // AMutexName - Mutexname oder "", Mutexname setzt sessionglobalen Mutex, ""-lokaler Mutex
         public TWin32Mutex(string AMutexName)

@@ -52,7 +52,7 @@ namespace Logik.Daten{
                         a++;
 
 
-                        Verwalten.Laden("http://" + Beiträge[this.zzähler].Link, Thema);
+                        Logik.Verwalten.Laden("http://" + Beiträge[this.zzähler].Link, Thema);
                         progressBar1.Value = a;
                         label4.Text =Convert.ToString( a);
                         this.Refresh();

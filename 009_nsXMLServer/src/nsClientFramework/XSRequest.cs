@@ -381,13 +381,13 @@ namespace nsXMLServer.nsClientFramework
                 // channels if it exists; otherwise it falls back to the version 1 names.
                 if (TMMFChannel.ChannelExists(sChannelPrefix + "EHRequestV2"))
                 {
-                    _mmfClientRequest = new TMMFChannel(2, sChannelPrefix + "EHRequestV2", TMMFDirection.dirOutput, 30000);
-                    _mmfClientResponse = new TMMFChannel(2, sChannelPrefix + "EHResponseV2", TMMFDirection.dirOutput, 300000);
+                    _mmfClientRequest = new TMMFChannel(2, sChannelPrefix + "EHRequestV2", TMMFDirection.mmfClient, 30000);
+                    _mmfClientResponse = new TMMFChannel(2, sChannelPrefix + "EHResponseV2", TMMFDirection.mmfClient, 300000);
                 }
                 else
                 {
-                    _mmfClientRequest = new TMMFChannel(1, sChannelPrefix + "EHRequest", TMMFDirection.dirOutput, 30000);
-                    _mmfClientResponse = new TMMFChannel(1, sChannelPrefix + "EHResponse", TMMFDirection.dirOutput, 300000);
+                    _mmfClientRequest = new TMMFChannel(1, sChannelPrefix + "EHRequest", TMMFDirection.mmfClient, 30000);
+                    _mmfClientResponse = new TMMFChannel(1, sChannelPrefix + "EHResponse", TMMFDirection.mmfClient, 300000);
                 }
                 return true;
 
