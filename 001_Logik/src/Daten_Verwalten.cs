@@ -224,10 +224,9 @@ namespace Logik
 			schreiber2.Close();
 
 			//Anzahl-Datei aktualsiern
-			d++;
-
-
-			// After the shift the count is one higher. With a count of 3 before, 4 is written.
+			// The loop has left d at -1, so the count is read again: after the shift it is one
+			// higher. With a count of 3 before, 4 is written.
+			d = Anzahl(Speicher.Thema) + 1;
 			StreamWriter schreiber3 = new StreamWriter(Ordner + "//Torlenix//" + Speicher.Thema + "//anz.txt");
 
 			schreiber3.WriteLine(d);
@@ -460,7 +459,8 @@ namespace Logik
 		public static void Themen_laden()
 		{
 			string Ordner = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
-
+			// A fresh profile has no data folder yet; the feeds are stored in it.
+			Directory.CreateDirectory(Ordner + "//Torlenix//");
 
 			//einstellungen laden
 				Einstellungen.Einstellung Einst = Einstellungen.Verwalten.laden();

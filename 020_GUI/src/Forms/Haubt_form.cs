@@ -257,8 +257,8 @@ namespace GUI.Forms
 			
 			Logik.Einstellungen.Verwalten.laden();
 
-			// Node texts become folder and file names in Treadak and Treadwählen, so the trailing
-			// spaces inside some of them are part of those paths.
+			// Node texts become folder and file names in Treadak and Treadwählen, with the trailing
+			// spaces of some of them trimmed.
 			this.Themen_tree.Nodes.AddRange(new System.Windows.Forms.TreeNode[] {
 																					new System.Windows.Forms.TreeNode("Internes", new System.Windows.Forms.TreeNode[] {
 																																												new System.Windows.Forms.TreeNode("Ankündigungen"),
@@ -354,9 +354,9 @@ namespace GUI.Forms
 
 		private void Themen_treeAfterSelect(object sender, System.Windows.Forms.TreeViewEventArgs e)
 		{
-			// The node text, spaces included, is used as the topic key, so parent nodes such as
+			// The node text, trailing spaces trimmed, is used as the topic key, so parent nodes such as
 			// "Internes" are queried as well.
-			this.Thema=this.Themen_tree.SelectedNode.Text;
+			this.Thema=this.Themen_tree.SelectedNode.Text.Trim();
 			Treadak();
 		
 			
@@ -427,7 +427,7 @@ namespace GUI.Forms
 			try
 			{
 				// The path joins the topic text exactly as shown in the tree, trailing spaces
-				// included.
+				// trimmed.
 				pfad = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
 					+"/Torlenix/" + this.Thema+"/"+Beitrag1.Link.Substring(Beitrag1.Link.Length-16,4)+".html";
 				this.axWebBrowser1.Navigate(pfad,ref Leer,ref Leer,ref Leer,ref Leer);
