@@ -28,7 +28,7 @@ static class Program
                 break;
             case "timercontrol":
                 TimerControl.Control1.AxRegister("");
-                string clsid = @"CLSID\" + typeof(TimerControl.Control1).GUID.ToString("B").ToUpper();
+                string clsid = @"CLSID\" + Registry.ClassesRoot.OpenSubKey(@"TimerControl.Control1\CLSID").GetValue("");
                 using (RegistryKey key = Registry.ClassesRoot.OpenSubKey(clsid))
                     foreach (string sub in key.GetSubKeyNames())
                         Console.WriteLine(clsid + @"\" + sub + " = " + key.OpenSubKey(sub).GetValue(""));

@@ -8,7 +8,7 @@ Imports Microsoft.Win32
 Public Class Control
 
     Public Shared Sub ActiveXRegister(ByVal t As Type)
-        Dim clsid As String = "CLSID\" & t.GUID.ToString("B").ToUpper()
+        Dim clsid As String = "CLSID\" & ClassId(t)
         Using key As RegistryKey = Registry.ClassesRoot.CreateSubKey(clsid)
             key.SetValue("", t.FullName)
             key.CreateSubKey("Control").Close()
@@ -22,12 +22,21 @@ Public Class Control
                 server.SetValue("CodeBase", t.Assembly.CodeBase)
             End Using
         End Using
-        Registry.ClassesRoot.CreateSubKey(t.FullName & "\CLSID").SetValue("", t.GUID.ToString("B").ToUpper())
+        Registry.ClassesRoot.CreateSubKey(t.FullName & "\CLSID").SetValue("", ClassId(t))
     End Sub
 
     Public Shared Sub ActiveXUnregister(ByVal t As Type)
-        Registry.ClassesRoot.DeleteSubKeyTree("CLSID\" & t.GUID.ToString("B").ToUpper(), False)
+        Registry.ClassesRoot.DeleteSubKeyTree("CLSID\" & ClassId(t), False)
         Registry.ClassesRoot.DeleteSubKeyTree(t.FullName, False)
     End Sub
+
+    ' The class id of the type; where the runtime gives none (Mono), one derived from its full name.
+    Private Shared Function ClassId(ByVal t As Type) As String
+        Dim id As Guid = t.GUID
+        If id = Guid.Empty Then
+            id = New Guid(System.Security.Cryptography.MD5.Create().ComputeHash(System.Text.Encoding.UTF8.GetBytes(t.FullName)))
+        End If
+        Return id.ToString("B").ToUpper()
+    End Function
 
 End Class
