@@ -418,11 +418,10 @@ namespace Logik
 			//letztenb eitrag löschen
 			int Ungültig = Anzahl(Thema);
 
-			// After all comparisons, the file numbered with the count is removed once more and the
-			// count lowered again. Beitrag_Speichern leaves a file at that number.
+			// After all comparisons, the file numbered with the count is removed; it lies past the
+			// last post (Beitrag_Speichern leaves an empty one there), so the count stays.
 			File.Delete(Ordner + "//Torlenix//" + Thema + "//" + Convert.ToString(Ungültig) + ".txt");
 
-			Ungültig--;
 			//neue Anzahl schreiben
 			StreamWriter schreiber1;
 			schreiber1 = new StreamWriter(Ordner + "//Torlenix//" + Thema + "//anz.txt");

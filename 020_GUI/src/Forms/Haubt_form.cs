@@ -464,8 +464,9 @@ namespace GUI.Forms
 
 		private void Haubt_formClosing(object sender, System.ComponentModel.CancelEventArgs e)
 		{
-			// Ends the whole message loop rather than just this form.
-			Application.Exit();
+			// Ends the whole message loop rather than just this form; Exit would close this form
+			// again and so run this handler without end.
+			Application.ExitThread();
 		}
 
 		private void MenuItem7Click(object sender, System.EventArgs e)
