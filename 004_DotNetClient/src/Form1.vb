@@ -11,10 +11,9 @@ Partial Public Class Form1
 
     End Sub
 
-    Shared Sub Main()
-        ' Must precede creating any form, since Windows Forms controls need a single-threaded
-        ' apartment.
-        System.Threading.Thread.CurrentThread.ApartmentState = System.Threading.ApartmentState.STA
+    ' The attribute gives the thread a single-threaded apartment before any form is created, since
+    ' Windows Forms controls need one (a running thread's apartment can't be set on Mono).
+    <STAThread()> Shared Sub Main()
         ' Blocks in the message loop until this window closes.
         Application.Run(New Form1)
     End Sub

@@ -1,9 +1,8 @@
 Public Class Form1
 
-    Public Shared Sub Main()
-        ' Set before Run creates any controls, since Windows Forms expects a single-threaded
-        ' apartment on the UI thread.
-        System.Threading.Thread.CurrentThread.ApartmentState = Threading.ApartmentState.STA
+    ' The attribute sets the apartment before Run creates any controls, since Windows Forms expects
+    ' a single-threaded apartment on the UI thread (a running thread's can't be set on Mono).
+    <STAThread()> Public Shared Sub Main()
         System.Windows.Forms.Application.Run(New Form1)
     End Sub
 

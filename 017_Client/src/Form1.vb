@@ -9,10 +9,9 @@ Public Class Form1
     '
     ' The main entry point for the application.
     '
-    Public Shared Sub Main()
-        ' Windows Forms expects a single-threaded apartment on its UI thread, so it is set before
-        ' Application.Run starts the message loop.
-        System.Threading.Thread.CurrentThread.ApartmentState = System.Threading.ApartmentState.STA
+    ' Windows Forms expects a single-threaded apartment on its UI thread, so the attribute sets it
+    ' before Application.Run starts the message loop (a running thread's can't be set on Mono).
+    <STAThread()> Public Shared Sub Main()
         Application.Run(New Form1)
     End Sub 'Main
 

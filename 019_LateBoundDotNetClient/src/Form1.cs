@@ -20,11 +20,11 @@ namespace LateBoundDotNetClient
 
 		#region Windows Form Designer generated code
 
+		// The attribute sets this before Application.Run (a running thread's apartment can't be set
+		// on Mono), so the form and the COM objects created in the click handler run on an STA thread.
+		[STAThread]
 		public static void Main()
 		{
-			// This is set before Application.Run, so the form and the COM objects created in the
-			// click handler run on an STA thread.
-			Thread.CurrentThread.ApartmentState = ApartmentState.STA;
 			Application.Run(new Form1());
 		}
 

@@ -104,6 +104,14 @@ static partial class Tests
             Throws<Exception>(() => Click(form, "button1_Click"));
             form.Close();
         });
+
+        Test("019 the program starts from its Main", () =>
+        {
+            bool shown = false;
+            Answer<LateBoundDotNetClient.Form1>(form => { shown = true; form.Close(); });
+            LateBoundDotNetClient.Form1.Main();
+            Equal(true, shown);
+        });
     }
 
     static void Run(string example)

@@ -13,6 +13,7 @@ Public Module Tests
         Test("017 private exceptions: single level caught by the caller, multi-level corrected below", AddressOf PrivateExceptions)
         Test("007 AxRegister records the ActiveX entries, AxUnregister removes them", AddressOf TimerControlRegistry)
         Test("004 the window hosts the clock control", AddressOf ClientHostsClock)
+        Test("004, 006, 017 start from their Sub Main", AddressOf ProgramsStart)
         Console.WriteLine(Passed & " passed, " & Failed & " failed")
         Return If(Failed = 0, 0, 1)
     End Function
@@ -57,6 +58,24 @@ Public Module Tests
         form.Show()
         Equal(True, form.Controls.Contains(Member(Of TimerControl.Control1)(form, "control11")))
         form.Close()
+    End Sub
+
+    Private Sub ProgramsStart()
+        For Each program As Type In New Type() {GetType(DotNetClient.Form1), GetType(NotQuiteAsSimpleForm.Form1), GetType(Client.Form1)}
+            Dim opened As Form = Nothing
+            Dim timer As New Timer()
+            timer.Interval = 300
+            AddHandler timer.Tick, Sub()
+                                       For Each form As Form In Application.OpenForms
+                                           If form.GetType() Is program Then opened = form
+                                       Next
+                                       If opened IsNot Nothing Then opened.Close()
+                                   End Sub
+            timer.Start()
+            program.GetMethod("Main").Invoke(Nothing, Nothing)
+            timer.Dispose()
+            Equal(True, opened IsNot Nothing)
+        Next
     End Sub
 
     Private Sub Test(ByVal name As String, ByVal body As Action)
