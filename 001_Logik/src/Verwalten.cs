@@ -228,7 +228,7 @@ namespace Logik
                         {
                             Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
                             Pfad2 = Pfad2 + "-2.html";
-                            Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + ">Weiter</a>");
+                            Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
                             Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(2) + "/thread.html";
                             Laden(Addresse, Thema,2);
 
@@ -237,7 +237,7 @@ namespace Logik
                         {
                              Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
                             Pfad2 = Pfad2 + "-3.html";
-                            Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + ">Weiter</a>");
+                            Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
                             Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(3) + "/thread.html";
                             Laden(Addresse, Thema, 3);
                         }
@@ -245,7 +245,7 @@ namespace Logik
                         {
                             Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
                             Pfad2 = Pfad2 + "-4.html";
-                            Schreiben3.WriteLine("<a \"href=file:///" + Pfad2 + ">Weiter</a>");
+                            Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
                             Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(4) + "/thread.html";
                             Laden(Addresse, Thema, 4);
 
@@ -255,7 +255,7 @@ namespace Logik
                         {
                             Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
                             Pfad2 = Pfad2 + "-5.html";
-                            Schreiben3.WriteLine("<a \"href=file:///" + Pfad2 + ">Weiter</a>");
+                            Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
                             Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(5) + "/thread.html";
                             Laden(Addresse, Thema, 5);
 
@@ -265,7 +265,7 @@ namespace Logik
                         {
                             Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
                             Pfad2 = Pfad2 + "-6.html";
-                            Schreiben3.WriteLine("<a \"href=file:///" + Pfad2 + ">Weiter</a>");
+                            Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
                             Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(6) + "/thread.html";
                             Laden(Addresse, Thema, 6);
 
@@ -356,8 +356,8 @@ namespace Logik
             string a = "";
             int b = 0;
 
-            a = Addresse.Substring(Addresse.Length - 18, 4) + "-" + Convert.ToString(Seite);
-            string Pfad = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "/Torlenix/" + Thema + "/" + a + ".html";
+            a = Addresse.Substring(Addresse.Length - 18, 4);
+            string Pfad = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "/Torlenix/" + Thema + "/" + a + "-" + Convert.ToString(Seite) + ".html";
 
 
             string Pfad2 = Pfad; ;
@@ -412,47 +412,47 @@ namespace Logik
                 {
                     if (d == "<a href=\"archive/" + a + "/2/thread.html\">Weiter</a>")
                     {
-                        Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
+                        Pfad2 = Pfad.Substring(0, Pfad.Length - 7);
                         Pfad2 = Pfad2 + "-2.html";
-                        Schreiben3.WriteLine("<a href=file:///" + Pfad2 + ">Weiter</a>");
-                        Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(2) + "/thread.html";
+                        Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
+                        Addresse = Addresse.Substring(0, Addresse.Length - 13) + Convert.ToString(2) + "/thread.html";
                         Laden(Addresse, Thema, 2);
 
                     }
                     else if (d == "<a href=\"archive/" + a + "/3/thread.html\">Weiter</a>")
                     {
-                        Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
+                        Pfad2 = Pfad.Substring(0, Pfad.Length - 7);
                         Pfad2 = Pfad2 + "-3.html";
-                        Schreiben3.WriteLine("<a href=file:///" + Pfad2 + ">Weiter</a>");
-                        Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(3) + "/thread.html";
+                        Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
+                        Addresse = Addresse.Substring(0, Addresse.Length - 13) + Convert.ToString(3) + "/thread.html";
                         Laden(Addresse, Thema, 3);
                     }
                     else if (d == "<a href=\"archive/" + a + "/4/thread.html\">Weiter</a>")
                     {
-                        Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
+                        Pfad2 = Pfad.Substring(0, Pfad.Length - 7);
                         Pfad2 = Pfad2 + "-4.html";
-                        Schreiben3.WriteLine("<a href=file:///" + Pfad2 + ">Weiter</a>");
-                        Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(4) + "/thread.html";
+                        Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
+                        Addresse = Addresse.Substring(0, Addresse.Length - 13) + Convert.ToString(4) + "/thread.html";
                         Laden(Addresse, Thema, 4);
 
                     }
 
                     else if (d == "<a href=\"archive/" + a + "/5/thread.html\">Weiter</a>")
                     {
-                        Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
+                        Pfad2 = Pfad.Substring(0, Pfad.Length - 7);
                         Pfad2 = Pfad2 + "-5.html";
-                        Schreiben3.WriteLine("<a href=file:///" + Pfad + ">Weiter</a>");
-                        Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(5) + "/thread.html";
-                        Laden(Addresse, Thema, 6);
+                        Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
+                        Addresse = Addresse.Substring(0, Addresse.Length - 13) + Convert.ToString(5) + "/thread.html";
+                        Laden(Addresse, Thema, 5);
 
                     }
 
                     else if (d == "<a href=\"archive/" + a + "/6/thread.html\">Weiter</a>")
                     {
-                        Pfad2 = Pfad.Substring(0, Pfad.Length - 5);
+                        Pfad2 = Pfad.Substring(0, Pfad.Length - 7);
                         Pfad2 = Pfad2 + "-6.html";
-                        Schreiben3.WriteLine("<a href=file:///" + Pfad + ">Weiter</a>");
-                        Addresse = Addresse.Substring(0, Addresse.Length - 11) + Convert.ToString(6) + "/thread.html";
+                        Schreiben3.WriteLine("<a href=\"file:///" + Pfad2 + "\">Weiter</a>");
+                        Addresse = Addresse.Substring(0, Addresse.Length - 13) + Convert.ToString(6) + "/thread.html";
                         Laden(Addresse, Thema, 6);
 
                     }

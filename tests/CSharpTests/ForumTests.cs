@@ -1,5 +1,7 @@
 using System;
+using System.Diagnostics;
 using System.IO;
+using System.Threading;
 using System.Windows.Forms;
 using GUI.Forms;
 
@@ -48,6 +50,16 @@ static partial class Tests
             Contains("ListView", File.ReadAllText(data + "Windows Forms/1401.html"));
         });
 
+        Test("R1 a thread of three pages is stored whole, each page linking the next stored one", () =>
+        {
+            string folder = data + "Windows Forms/";
+            Func<string, string> link = file => "<a href=\"file:///" + (folder + file).Replace(" ", "%20") + "\">Weiter</a>";
+            Contains(link("1401-2.html"), File.ReadAllText(folder + "1401.html"));
+            Contains(link("1401-3.html"), File.ReadAllText(folder + "1401-2.html"));
+            Contains("Läuft, danke!", File.ReadAllText(folder + "1401-3.html"));
+            Equal(false, File.ReadAllText(folder + "1401-3.html").Contains("Weiter"));
+        });
+
         Test("R3 picking a topic lists its threads, also for a node ending in a space", () =>
         {
             topics.SelectedNode = topics.Nodes[1].Nodes[0];
@@ -85,23 +97,59 @@ static partial class Tests
             Equal("[B][QUOTE][/B]", text);
         });
 
-        Test("R8 the Link, E-Mail and Liste dialogs build their tags", () =>
+        Test("R8 the Link, E-Mail and Liste dialogs add their tags, and the editor answers again after each", () =>
         {
-            Link_form link = new Link_form();
-            EMail_form mail = new EMail_form();
-            Liste_form list = new Liste_form();
-            foreach (Form dialog in new Form[] { link, mail, list })
+            string text = null;
+            string enabled = "";
+            Action<Form, string[]> enter = (dialog, entries) =>
             {
-                dialog.Show();
-                foreach (string entry in dialog == list ? new[] { "1", "eins", "zwei", "" } : new[] { "Doku", dialog == link ? "http://example.org" : "mia@example.org" })
+                foreach (string entry in entries)
                 {
                     Get<TextBox>(dialog, "Text_txt").Text = entry;
                     Click(dialog, "OK_butClick");
                 }
-            }
-            Equal("[URL=http://example.org]Doku[/URL]", link.Link);
-            Equal("[EMAIL=mia@example.org]Doku[/EMAIL]", mail.Link);
-            Equal("[list=1]" + Environment.NewLine + "[*]eins" + Environment.NewLine + "[*]zwei" + Environment.NewLine + "[/list=1]", list.Link);
+            };
+            Answer<Neuerbeitrag_form>(editor =>
+            {
+                Answer<Link_form>(link => enter(link, new[] { "Doku", "http://example.org" }));
+                Click(editor, "Link_menClick");
+                enabled += editor.Enabled;
+                Answer<EMail_form>(mail => enter(mail, new[] { "Doku", "mia@example.org" }));
+                Click(editor, "EMail_menClick");
+                enabled += editor.Enabled;
+                Answer<Liste_form>(list => enter(list, new[] { "1", "eins", "zwei", "" }));
+                Click(editor, "Liste_menClick");
+                enabled += editor.Enabled;
+                text = Get<TextBox>(editor, "Text_txt").Text;
+                Click(editor, "Abbrechen_butClick");
+            });
+            Click(main, "Antworten_menClick");
+            Equal("TrueTrueTrue", enabled);
+            Equal("[URL=http://example.org]Doku[/URL][EMAIL=mia@example.org]Doku[/EMAIL][list=1]" + Environment.NewLine + "[*]eins" + Environment.NewLine + "[*]zwei" + Environment.NewLine + "[/list=1]", text);
+        });
+
+        Test("R8 OK hands the open thread's addreply address to xdg-open, and the reader goes on", () =>
+        {
+            string dir = Environment.GetEnvironmentVariable("HOME") + "/xdg";
+            Directory.CreateDirectory(dir);
+            File.WriteAllText(dir + "/xdg-open", "#!/bin/sh\necho \"$@\" >> " + dir + "/log\n");
+            Process.Start("chmod", "+x " + dir + "/xdg-open").WaitForExit();
+            Environment.SetEnvironmentVariable("PATH", dir + ":" + Environment.GetEnvironmentVariable("PATH"));
+            Exception failure = null;
+            bool open = false;
+            Answer<Neuerbeitrag_form>(editor =>
+            {
+                try { Click(editor, "OK_butClick"); } catch (Exception e) { failure = e; }
+                for (int i = 0; i < 50 && !File.Exists(dir + "/log"); i++)
+                    Thread.Sleep(100);
+                open = editor.Visible;
+                editor.Close();
+            });
+            Click(main, "Antworten_menClick");
+            if (failure != null)
+                throw failure;
+            Equal("http://www.torlenix.de/wbb2/addreply.php?threadid=1201\n", File.ReadAllText(dir + "/log"));
+            Equal(true, open && !main.IsDisposed);
         });
 
         Test("R6 R7 Info opens as a dialog, Beenden closes the main window", () =>

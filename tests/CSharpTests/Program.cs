@@ -12,6 +12,7 @@ using System.Windows.Forms;
 static partial class Tests
 {
     static int _passed, _failed;
+    static string _running;
     public static readonly string Bin = AppDomain.CurrentDomain.BaseDirectory;
 
     [STAThread]
@@ -35,6 +36,13 @@ static partial class Tests
         Thread xmlServer = new Thread(() => XMLServerStub.Program.Main(new[] { "18080", "18085", Environment.GetEnvironmentVariable("CSHARPTESTS_HOME") })) { IsBackground = true };
         xmlServer.Start();
         Thread.Sleep(1500);
+        // A test that never returns (a dead modal loop) fails the run instead of stopping it.
+        new Thread(() =>
+        {
+            Thread.Sleep(300000);
+            Console.WriteLine("FAIL " + _running + ": did not end within 5 minutes of the run");
+            Environment.Exit(1);
+        }) { IsBackground = true }.Start();
 
         LibraryTests();
         XmlClientTests();
@@ -46,6 +54,7 @@ static partial class Tests
 
     static void Test(string name, Action test)
     {
+        _running = name;
         try
         {
             test();

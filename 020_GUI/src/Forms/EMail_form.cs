@@ -88,7 +88,7 @@ namespace GUI.Forms
 		public string Link
 		{
 			// Holds the finished [EMAIL] tag after OK, or an empty string after Abbrechen; null if
-			// the form is hidden any other way.
+			// the form is closed any other way.
 			get{return Text_str;}
 			set{Text_str=value;}
 		}
@@ -96,7 +96,7 @@ namespace GUI.Forms
 		private void Abbrechen_butClick(object sender, System.EventArgs e)
 		{
 			Text_str="";
-			this.Hide();
+			this.DialogResult=DialogResult.Cancel;
 		}
 
 		/// <summary>
@@ -108,7 +108,7 @@ namespace GUI.Forms
 			if(Eingabe)
 			{
 				Text_str ="[EMAIL="+Text_txt.Text+"]"+puffer+"[/EMAIL]";
-				this.Hide();
+				this.DialogResult=DialogResult.OK;
 			}
 			else
 			{

@@ -109,7 +109,7 @@ namespace GUI.Forms
         {
             // An empty string makes the caller append nothing.
             Text_str = "";
-            this.Hide();
+            this.DialogResult = DialogResult.Cancel;
         }
 
         private void OK_butClick(object sender, System.EventArgs e)
@@ -117,8 +117,8 @@ namespace GUI.Forms
             if (Eingabe == true)
             {
                 this.Text_str = "[URL=" + Text_txt.Text + "]" + puffer + "[/URL]";
-                // The dialog hides instead of closing so the caller can still read Link.
-                this.Hide();
+                // Ending the dialog leaves it open until the caller has read Link.
+                this.DialogResult = DialogResult.OK;
             }
             else
             {

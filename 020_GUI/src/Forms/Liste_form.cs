@@ -109,7 +109,7 @@ namespace GUI.Forms
 				// [/list=1].
 				Text_str="[list="+puffer+"]"+System.Environment.NewLine+epuffer+"[/list="+puffer+"]";
 			}
-			this.Hide();
+			this.DialogResult=DialogResult.OK;
 		}
 
 		private void Abbrechen_butClick(object sender, System.EventArgs e)
@@ -123,7 +123,7 @@ namespace GUI.Forms
 			else
 			{
 				Text_str="";
-				this.Hide();
+				this.DialogResult=DialogResult.Cancel;
 			}
 		}
 
@@ -141,7 +141,7 @@ namespace GUI.Forms
 				{
 					end();
 				}
-				// The box is cleared even after end() has hidden the form.
+				// The box is cleared even after end() has ended the dialog.
 				Text_txt.Text="";
 			}
 			else

@@ -418,7 +418,7 @@ namespace GUI.Forms
             }
         }
         /// <summary>
-        /// ShowDialog blocks until the dialog hides itself, so Link is complete when it is read. If
+        /// ShowDialog blocks until the dialog sets its DialogResult, so Link is complete when it is read. If
         /// the dialog is closed from its window frame before OK, Link can still be null, and
         /// concatenating null adds nothing.
         /// </summary>
@@ -430,7 +430,7 @@ namespace GUI.Forms
             selected_int = Text_txt.SelectionStart;
             Text_txt.Text = Text_txt.Text + link_form1.Link;
             Text_txt.SelectionStart = selected_int;
-            // Link_form hides rather than closes on OK and cancel. That keeps its fields readable
+            // Link_form ends the dialog on OK and cancel without closing, so its fields stay readable
             // until this Close.
             link_form1.Close();
         }
@@ -607,14 +607,16 @@ namespace GUI.Forms
         }
 
         /// <summary>
-        /// Opens the reply page in the default browser through the shell. The text is not sent, and
-        /// this form stays open so it can still be copied.
+        /// Opens the reply page in the default browser through the shell, on Unix through xdg-open.
+        /// The text is not sent, and this form stays open so it can still be copied.
         /// </summary>
         private void OK_butClick(object sender, System.EventArgs e)
         {
             // Nummer_int is an int, so the query string holds only digits, with an optional minus
             // sign.
-            Process.Start ("http://www.torlenix.de/wbb2/addreply.php?threadid=" + Nummer_int.ToString());
+            string url = "http://www.torlenix.de/wbb2/addreply.php?threadid=" + Nummer_int.ToString();
+            // Mono can't shell-execute an address; on Unix the desktop's URL handler takes it.
+            if (Environment.OSVersion.Platform == PlatformID.Unix) Process.Start ("xdg-open", url); else Process.Start (url);
         }
     }
 }
