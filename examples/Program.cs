@@ -24,7 +24,9 @@ static class Program
                 Application.Run(new Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server.ViewTokenForm(0));
                 break;
             case "debugger":
-                Console.WriteLine("debugger started: " + new nsXMLServer.nsDebugger.nsStartup.TXSDebuggerStartup().Init());
+                var startup = new nsXMLServer.nsDebugger.nsStartup.TXSDebuggerStartup();
+                Console.WriteLine("debugger started: " + startup.Init());
+                startup.Deinit();
                 break;
             case "timercontrol":
                 TimerControl.Control1.AxRegister("");

@@ -12,7 +12,7 @@ namespace ComServerUsedByDotNet
     {
         public string GetTimeFromCom(bool showSeconds)
         {
-            return "COM server stand-in, time = " + (showSeconds ? DateTime.Now.ToLongTimeString() : DateTime.Now.ToShortTimeString());
+            return "Time = " + (showSeconds ? DateTime.Now.ToLongTimeString() : DateTime.Now.ToShortTimeString());
         }
     }
 }

@@ -88,18 +88,43 @@ static partial class Tests
             }
         });
 
-        Test("018 TXSDebuggerStartup stays off without XMLServer.Debugger.dll", () =>
+        Test("018 TXSDebuggerStartup starts the debugger beside it with its config's keys and start breakpoint; Deinit ends it", () =>
         {
-            Equal(false, new nsXMLServer.nsDebugger.nsStartup.TXSDebuggerStartup().Init());
+            var startup = new nsXMLServer.nsDebugger.nsStartup.TXSDebuggerStartup();
+            TextWriter console = Console.Out;
+            StringWriter lines = new StringWriter();
+            Console.SetOut(lines);
+            try
+            {
+                Equal(true, startup.Init());
+                nsXMLServer.nsDebugger.nsTypes.TXSDebuggerInternal.SetVariable(@"XS\VAR\Requests", "1");
+                startup.Deinit();
+                nsXMLServer.nsDebugger.nsTypes.TXSDebuggerInternal.SetVariable(@"XS\VAR\Requests", "2");
+            }
+            finally
+            {
+                Console.SetOut(console);
+            }
+            Equal(@"debugger: Init monitor True, port 8095, log False, memory infos False
+debugger: RegisterVarKey XS\VAR\Requests
+debugger: RegisterThreadKey XS\THREAD\Worker
+debugger: RegisterObjKey XS\OBJ\Session
+debugger: RegisterBreakpointKey XS\BRK\XSServer\Start\*
+debugger: Breakpoint XS\BRK\XSServer\Start\*
+debugger: SetVariable XS\VAR\Requests = 1
+debugger: DeInit
+", lines.ToString().Replace("\r\n", "\n"));
         });
 
-        Test("019 Get Time creates the class named by the ProgID; an unknown ProgID fails", () =>
+        Test("019 Get Time creates the class named by the ProgID and shows the seconds in its label; an unknown ProgID fails", () =>
         {
             var form = new LateBoundDotNetClient.Form1();
             form.Show();
             Get<CheckBox>(form, "_checkBox1").Checked = true;
             Click(form, "button1_Click");
-            Equal("COM server stand-in, time = " + DateTime.Now.ToLongTimeString(), Get<Label>(form, "_label2").Text);
+            Label label = Get<Label>(form, "_label2");
+            Equal("Time = " + DateTime.Now.ToLongTimeString(), label.Text);
+            Equal(true, TextRenderer.MeasureText(label.Text, label.Font).Width <= label.Width);
             Get<TextBox>(form, "_textBox1").Text = "Unbekannt.Class1";
             Throws<Exception>(() => Click(form, "button1_Click"));
             form.Close();
