@@ -117,7 +117,7 @@ namespace GUI.Forms
             if (Eingabe == true)
             {
                 this.Text_str = "[URL=" + Text_txt.Text + "]" + puffer + "[/URL]";
-                // Ending the dialog leaves it open until the caller has read Link.
+                // Setting DialogResult ends ShowDialog without disposing the form, so the caller can still read Link.
                 this.DialogResult = DialogResult.OK;
             }
             else

@@ -430,8 +430,8 @@ namespace GUI.Forms
             selected_int = Text_txt.SelectionStart;
             Text_txt.Text = Text_txt.Text + link_form1.Link;
             Text_txt.SelectionStart = selected_int;
-            // Link_form ends the dialog on OK and cancel without closing, so its fields stay readable
-            // until this Close.
+            // Link_form ends ShowDialog on OK and cancel without being disposed, so its fields stay
+            // readable until this Close.
             link_form1.Close();
         }
         /// <summary>
