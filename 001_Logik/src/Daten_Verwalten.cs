@@ -482,6 +482,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Ankündigungen");
 			}
@@ -499,6 +500,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Wünsche und Kritik");
 			}
@@ -517,6 +519,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("C#");
 			}
@@ -536,6 +539,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Sicherheit");
 
@@ -554,6 +558,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Windows Forms");
 	
@@ -572,6 +577,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("ASP.NET");
 	
@@ -590,6 +596,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("ADO.NET");
 	
@@ -608,6 +615,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("DirectX");
 	
@@ -626,6 +634,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Enterprise-Entwicklung");
 	
@@ -644,6 +653,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Integrierte Entwicklungsumgebungen");
 	
@@ -662,6 +672,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Frameworks");
 	
@@ -680,6 +691,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Webserver");
 	
@@ -700,6 +712,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Werkzeuge");
 	
@@ -718,6 +731,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Projekte");
 	
@@ -736,6 +750,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen("Sonstiges");
 	
@@ -753,6 +768,7 @@ namespace Logik
 				writer.WriteLine(reader.ReadToEnd());
 
 				writer.Close();
+				reader.Close();
 
 				Daten.Verwalten.Thema_Einlesen(".NET Komponentensammlung");
 	

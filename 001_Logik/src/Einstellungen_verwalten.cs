@@ -1,6 +1,8 @@
 using System;
 using System.Windows;
 using System.IO;
+using System.Security.Cryptography;
+using System.Text;
 
 namespace Logik
 {
@@ -37,8 +39,9 @@ namespace Logik
 
 						schreiber.WriteLine(Einst.Benutzername);
 						// The line order is the file format. Laden maps line 0 to the user name,
-						// line 1 to the password and lines 2 to 17 to Foren[0] to Foren[15].
-						schreiber.WriteLine(Einst.Passwort);
+						// line 1 to the password and lines 2 to 17 to Foren[0] to Foren[15]. The
+						// password is kept protected for the current user, as Base64.
+						schreiber.WriteLine(Convert.ToBase64String(ProtectedData.Protect(Encoding.UTF8.GetBytes(Einst.Passwort), null, DataProtectionScope.CurrentUser)));
 
 						// The flags are written as the text True or False, which Convert.ToBoolean
 						// in Laden parses back.
@@ -76,6 +79,7 @@ namespace Logik
 				// A missing file or a line that is not a boolean ends reading here. Fields already
 				// read keep their values and the rest keep their defaults, so loading never
 				// throws.
+				StreamReader reader = null;
 				try
 				{
 
@@ -84,7 +88,7 @@ namespace Logik
 					string Ordner = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
 
 					//Datei zum lesen öffnen
-					StreamReader reader = new StreamReader(Ordner + "//Torlenix//Einstellungen.txt");
+					reader = new StreamReader(Ordner + "//Torlenix//Einstellungen.txt");
 
 
 
@@ -100,7 +104,9 @@ namespace Logik
 								Einst.Benutzername = d;
 								break;
 							case 1://Passwort
-								Einst.Passwort = d;
+								// A file saved before the password was protected still holds it as text.
+								try { Einst.Passwort = Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(d), null, DataProtectionScope.CurrentUser)); }
+								catch { Einst.Passwort = d; }
 								break;
 							case 2://Foren
 								Einst.Foren[0] = Convert.ToBoolean(d);
@@ -168,6 +174,10 @@ namespace Logik
 				}
 				catch
 				{}
+				finally
+				{
+					if(reader != null) reader.Close();
+				}
 				
 				
 

@@ -289,6 +289,7 @@ namespace Logik
                                 StreamWriter Schreiben = new StreamWriter(c);
                                 Schreiben.WriteLine(Lesen.ReadToEnd());
                                 Schreiben.Close();
+                                Lesen.Close();
                                 Schreiben3.WriteLine("<link rel=\"stylesheet\"  href=\"file:///" + Pfad.Substring(0, Pfad.Length - 10) + "/archive.css\"" + d.Substring(d.Length - 3, 3));
                             }
                         }
@@ -302,9 +303,10 @@ namespace Logik
                 }
                 
                 Schreiben3.Close();
+                ResponseReader2.Close();
 
 
-                StreamReader lesen2 = new StreamReader(Datei + "p",Encoding.Default);
+                StreamReader lesen2 = new StreamReader(Datei + "p");
                 StreamWriter Schreiben2 = new StreamWriter(Datei);
                 d = lesen2.ReadToEnd();
             
@@ -475,6 +477,7 @@ namespace Logik
                             StreamWriter Schreiben = new StreamWriter(c);
                             Schreiben.WriteLine(Lesen.ReadToEnd());
                             Schreiben.Close();
+                            Lesen.Close();
                          
                         }
                     }
@@ -489,6 +492,7 @@ namespace Logik
 
             //schreibe alles in ersten Pfad zum lesen
             Schreiben3.Close();
+            ResponseReader2.Close();
 
 
             StreamReader lesen2 = new StreamReader(Datei + "p");

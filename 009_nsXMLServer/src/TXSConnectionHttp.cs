@@ -238,11 +238,13 @@ int iRead = 0;
 
 // HttpWebResponse reports -1 when there is no Content-Length header, and any value up to 0 takes
 // the read-to-end branch. With a length of 3000, reading continues until 3000 bytes have been
-// collected.
+// collected; a connection that ends before that fails the request.
 if(AContentLength > 0)
     while(AResponse.Length < AContentLength)
     {
         iRead = ARespStream.Read(myBuffer, 0, iBufferSize);
+        if(iRead == 0)
+            throw new IOException("Die Verbindung endete vor der angegebenen Content-Length");
         AResponse.Write(myBuffer, 0, iRead);
     }
 else
@@ -273,6 +275,17 @@ for(int iCnt = 0; iCnt < 6; iCnt++)
     myKey = myKey + tempGuid[iCnt].ToString("X2");
 
 return(myKey);
+}
+
+/// <summary>
+/// Kodiert einen Parameter "Name=Wert" für die Query: Name und Wert getrennt, das erste '=' bleibt.
+/// </summary>
+private static String EscapeParam(String AParam)
+{
+int iPos = AParam.IndexOf("=");
+if(iPos < 0)
+    return(Uri.EscapeDataString(AParam));
+return(Uri.EscapeDataString(AParam.Substring(0, iPos)) + "=" + Uri.EscapeDataString(AParam.Substring(iPos + 1)));
 }
 
 /// <summary>
@@ -441,11 +454,12 @@ public override TXSResponse SendParams(String[] ARequestParams, Hashtable AReque
 {
 String myUrl = _uriConnection.ToString();
 
+// Name und Wert werden je für sich URL-kodiert, das '=' dazwischen bleibt
 for(int i = 0; i < ARequestParams.Length; i++)
     if(i == 0)
-    myUrl = myUrl + @"?" + ARequestParams[i];
+    myUrl = myUrl + @"?" + EscapeParam(ARequestParams[i]);
 else
-    myUrl = myUrl + @"&" + ARequestParams[i];
+    myUrl = myUrl + @"&" + EscapeParam(ARequestParams[i]);
 
 // Check ob Daten vorhanden sind
 if((ARequestData == null) || (ARequestData.Count <= 0))

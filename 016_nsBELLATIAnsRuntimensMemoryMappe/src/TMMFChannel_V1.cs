@@ -173,13 +173,17 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
                   throw new Exception("MapViewOfFile lieferte kein Handle zurück");
               }
 
-              // Both sides clear the flag after mapping, so the channel starts in the writable
-              // state.
-              SetStateReset();
+              // The server clears the flag after mapping, so the channel starts in the writable state;
+              // a client keeps a package the server may already have written.
+              if (_mmfDirection == TMMFDirection.mmfServer)
+              {
+                 SetStateReset();
+              }
 
           }
           catch (Exception e9)
           {
+              Close();
               throw new Exception("Fehler in MMF-Create", e9);
           }
       }

@@ -200,13 +200,17 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
                    throw new Exception("MapViewOfFile lieferte kein Handle zurück");
                 }
 
-                // Clearing the flag on either side puts the channel into the state where the next
-                // write may proceed.
-                SetStateReset();
+                // The server clears the flag after mapping, so the channel starts in the writable state;
+                // a client keeps a package the server may already have written.
+                if (_mmfDirection == TMMFDirection.mmfServer)
+                {
+                   SetStateReset();
+                }
 
             }
             catch (Exception e11)
             {
+               Close();
                throw new Exception("Fehler in MMF-Create", e11);
             }
          }
@@ -278,10 +282,10 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
             try
             {
                 Byte[] baBuffer = new Byte[_iLengthBufferData];                   
-                // An empty array yields 0 here, so the loop does not run and nothing is written or
-                // signaled.
+                // An empty array yields 0 here; the loop still runs once and signals an empty last
+                // chunk.
                 int ic = ostream.Read(baBuffer, 0, _iLengthBufferData);        
-                while (ic > 0)
+                do
                 {
                     WaitForWrite();            
                     WriteBytes(_iOffsetBufferData, baBuffer, ic); 
@@ -292,7 +296,7 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
                     bool bEOS = (icNext <= 0);
                     SetStateWrite(ic, bEOS );    
                     ic = icNext;
-                } 
+                } while (ic > 0);
             }
             finally
             {

@@ -22,7 +22,9 @@ static partial class Tests
             for (int i = 0; i < 16; i++)
                 forums.SetItemChecked(i, i == 2 || i == 4);
             Click(settings, "OK_butClick");
-            Equal("Mia\ngeheim\nFalse\nFalse\nTrue\nFalse\nTrue", string.Join("\n", File.ReadAllLines(data + "Einstellungen.txt"), 0, 7));
+            string[] lines = File.ReadAllLines(data + "Einstellungen.txt");
+            Equal("Mia\nFalse\nFalse\nTrue\nFalse\nTrue", lines[0] + "\n" + string.Join("\n", lines, 2, 5));
+            Equal(false, lines[1].Contains("geheim"));
 
             settings = new Einstellungen_form();
             settings.Show();

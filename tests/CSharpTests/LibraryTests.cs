@@ -51,7 +51,7 @@ static partial class Tests
             Equal(false, TRSACryptography.VerifyData(text, signature, rsa.ToXmlString(false)));
         });
 
-        Test("016 TMMFChannel carries packages from client to server, in both versions", () =>
+        Test("016 TMMFChannel carries packages from client to server, and one the server wrote before the client opened, in both versions", () =>
         {
             foreach (int version in new[] { 1, 2 })
             {
@@ -66,6 +66,13 @@ static partial class Tests
                 client.Close();
                 server.Close();
                 Equal(70004, received.Length);
+
+                server = new TMMFChannel(version, name + "Vorab", TMMFDirection.mmfServer, 10000);
+                server.WritePackage("Vorab");
+                client = new TMMFChannel(version, name + "Vorab", TMMFDirection.mmfClient, 10000);
+                Equal("Vorab", client.ReadPackageAsString());
+                client.Close();
+                server.Close();
                 Throws<InvalidOperationException>(() => new TMMFChannel(3, name, TMMFDirection.mmfServer, 10));
             }
         });

@@ -1,9 +1,12 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Net;
+using System.Net.Sockets;
 using System.Reflection;
 using System.Security.Cryptography;
 using System.Text;
+using System.Threading;
 using nsXMLServer.nsClientFramework;
 
 // The 009 XML server client over http and tcp against the server stand-in, and over file:// to the 021 express host.
@@ -19,10 +22,10 @@ static partial class Tests
                 TXMLServerClient client = new TXMLServerClient();
                 client.Connect(address);
                 TXSRequestV3 request = client.GetEmptyXSRequestV3();
-                request.SetRequest(new[] { "Command=GetReport", "Report=Umsatz 2026" });
+                request.SetRequest(new[] { "Command=GetReport", "Report=Umsatz & Kosten #2026" });
                 TXSResponse response = request.ProcessRequest();
                 Equal(1, response.Count);
-                Contains("<Param Name=\"Report\">Umsatz 2026</Param>", response.GetItem("Default").ToString());
+                Contains("<Param Name=\"Report\">Umsatz &amp; Kosten #2026</Param>", response.GetItem("Default").ToString());
 
                 request = client.GetEmptyXSRequestV3();
                 request.SetRequest(Guid.NewGuid(), new[] { "<Save Name=\"Kunde\" />" }, "VIEW_KUNDE", null);
@@ -52,13 +55,30 @@ static partial class Tests
             Contains("Geheim", request.ProcessRequest().GetItem(0).ToString());
         });
 
-        Test("009 a wrong server address fails the request", () =>
+        Test("009 a wrong server address, or an answer cut off before its Content-Length, fails the request", () =>
         {
             TXMLServerClient client = new TXMLServerClient();
             client.Connect("http://127.0.0.1:1/");
             TXSRequestV3 request = client.GetEmptyXSRequestV3();
             request.SetRequest(new[] { "Command=GetReport" });
             Throws<Exception>(() => request.ProcessRequest());
+
+            TcpListener cut = new TcpListener(IPAddress.Loopback, 0);
+            cut.Start();
+            new Thread(() =>
+            {
+                using (TcpClient peer = cut.AcceptTcpClient())
+                {
+                    peer.GetStream().Read(new byte[4096], 0, 4096);
+                    byte[] answer = Encoding.ASCII.GetBytes("HTTP/1.1 200 OK\r\nContent-Count: 1\r\nContent-Length: 100\r\nConnection: close\r\n\r\n<XMLServerResponse");
+                    peer.GetStream().Write(answer, 0, answer.Length);
+                }
+            }) { IsBackground = true }.Start();
+            client.Connect("http://127.0.0.1:" + ((IPEndPoint)cut.LocalEndpoint).Port + "/");
+            request = client.GetEmptyXSRequestV3();
+            request.SetRequest(new[] { "Command=GetReport" });
+            Throws<Exception>(() => request.ProcessRequest());
+            cut.Stop();
         });
     }
 }

@@ -40,7 +40,7 @@ namespace Logik.Daten{
                 this.zzähler = zähler;
                 progressBar1.Maximum = a;
                 this.label2.Text = Thema;
-                label6.Text = this.zzähler.ToString();
+                label6.Text = a.ToString();
                 this.Refresh();
                 a = 0;
 

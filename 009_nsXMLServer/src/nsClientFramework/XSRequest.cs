@@ -190,6 +190,8 @@ namespace nsXMLServer.nsClientFramework
         /// </summary>
         public bool Connect(string AConnection)
         {
+            // A connection still open is ended first, with its host and channels.
+            Disconnect();
             Uri uconn = new Uri(AConnection);
             string s = uconn.Scheme.ToUpper();
             if (s == "HTTP")
@@ -418,9 +420,9 @@ namespace nsXMLServer.nsClientFramework
 
                 try
                 {
-                    _mmfClientRequest.WritePackage("EXIT");
                     try
                     {
+                        _mmfClientRequest.WritePackage("EXIT");
                         if (!_pExpressHost.WaitForExit(30000))
                         {
                             throw new Exception("Fehler beim beenden des ExpressHost");
