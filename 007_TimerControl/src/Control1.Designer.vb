@@ -6,6 +6,10 @@ Partial Public Class Control1
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
         MyBase.Dispose(disposing)
+        ' The timer is not in components; it is stopped and released with the control.
+        If disposing AndAlso Not timer1 Is Nothing Then
+            timer1.Dispose()
+        End If
         If Not components Is Nothing Then
             components.Dispose()
         End If

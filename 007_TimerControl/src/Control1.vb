@@ -71,12 +71,14 @@ Public Class Control1
         ' The instance is created only for its type, which is what gets registered for ActiveX
         ' use.
         Control.ActiveXRegister(x.GetType())
+        x.Dispose()
     End Sub
 
     <System.Runtime.InteropServices.ComUnregisterFunction()> _
     Public Shared Sub AxUnregister(ByVal regkey As String)
         Dim x As New Control1()
         Control.ActiveXUnregister(x.GetType())
+        x.Dispose()
     End Sub
 
 End Class

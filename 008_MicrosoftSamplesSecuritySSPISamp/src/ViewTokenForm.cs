@@ -55,8 +55,8 @@ namespace Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server
             TokDumpSrvLib.ITokDump tok = new TokDumpSrvLib.TokDumpClass();
 		    string cad = tok.TokenDump((uint) TOKDUMP_OPTIONS.TDO_ALL); 
             // This path must match the one in ViewTokenForm_Load, or the browser shows a different
-            // or missing file.
-            System.IO.StreamWriter sr = new System.IO.StreamWriter( "\\temp.html" );
+            // or missing file. The user's temp folder is writable without administrator rights.
+            System.IO.StreamWriter sr = new System.IO.StreamWriter( System.IO.Path.Combine(System.IO.Path.GetTempPath(), "temp.html") );
 			sr.Write(cad);
 			sr.Close();
 				
@@ -130,7 +130,7 @@ namespace Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server
 			// are passed as placeholders.
 			Object navflags = 0, navTargetF = "", postd = "", hdrs = "";
 			
-			string navTarget = "\\temp.html";
+			string navTarget = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "temp.html");
 			webToken.Navigate(navTarget, ref navflags, ref navTargetF, ref postd, ref hdrs); 
 		}
 

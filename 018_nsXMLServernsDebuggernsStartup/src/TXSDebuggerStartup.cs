@@ -129,7 +129,7 @@ namespace nsXMLServer.nsDebugger.nsStartup
 				// The error is shown to the user and then rethrown, so the caller still sees the
 				// failure.
 				MessageBox.Show(ex.ToString());
-				throw ex;
+				throw;
 			}
 		}
 

@@ -115,7 +115,8 @@ namespace nsXMLServer.nsExpressHost
 
             try
             {
-                ReleaseMutex(_ipMutex);
+                if (!ReleaseMutex(_ipMutex))
+                    throw new Exception("ReleaseMutex schlug fehl");
             }
             catch (Exception ex)
             {

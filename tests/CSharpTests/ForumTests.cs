@@ -127,7 +127,7 @@ static partial class Tests
             });
             Click(main, "Antworten_menClick");
             Equal("TrueTrueTrue", enabled);
-            Equal("[URL=http://example.org]Doku[/URL][EMAIL=mia@example.org]Doku[/EMAIL][list=1]" + Environment.NewLine + "[*]eins" + Environment.NewLine + "[*]zwei" + Environment.NewLine + "[/list=1]", text);
+            Equal("[URL=http://example.org]Doku[/URL][EMAIL=mia@example.org]Doku[/EMAIL][list=1]" + Environment.NewLine + "[*]eins" + Environment.NewLine + "[*]zwei" + Environment.NewLine + "[/list]", text);
         });
 
         Test("R8 OK hands the open thread's addreply address to xdg-open, and the reader goes on", () =>

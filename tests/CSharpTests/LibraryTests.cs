@@ -81,7 +81,7 @@ static partial class Tests
         {
             var form = new Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server.ViewTokenForm(0);
             form.Show();
-            Contains(Environment.UserName, File.ReadAllText("/temp.html"));
+            Contains(Environment.UserName, File.ReadAllText(Path.Combine(Path.GetTempPath(), "temp.html")));
             Contains(Environment.UserName, Get<TextBox>(Get<AxSHDocVw.AxWebBrowser>(form, "webToken"), "_page").Text);
             form.Close();
         });

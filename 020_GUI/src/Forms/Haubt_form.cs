@@ -479,18 +479,21 @@ namespace GUI.Forms
 			}
 			catch(Exception Fehler)
 			{
-				// Errors are told apart only by comparing their full localized message text; any
-				// other message, or a different system language, ends in this catch with no notice
-				// at all.
+				// The connection error is told apart by its full localized message text, a missing
+				// data folder by its type; any other error is shown with its own message.
 				if(Fehler.Message == "Die zugrundeliegende Verbindung wurde geschlossen: Der Remotename konnte nicht aufgelöst werden.")
 				{
 					MessageBox.Show("Es konnte keine verbindung gefunden  werden bitte stellen sie die verbindung her " +
 						"und versuchen sie es erneut", "Fehler",MessageBoxButtons.OK,MessageBoxIcon.Stop,MessageBoxDefaultButton.Button1);
 				}
-				else if(Fehler.Message =="Ein Teil des Pfades E:\\Dokumente und Einstellungen\\Nutzer\\Eigene Dateien\\Torlenix\\Ankündigungen.xml konnte nicht gefunden werden.")	
+				else if(Fehler is System.IO.DirectoryNotFoundException)	
 				{
 					MessageBox.Show("Bitte Stellen sie im Einstellungsdialog die Foren ein die sie gern Beziehen würden",
 						"Bitte Einstellung Tätigen",MessageBoxButtons.OK,MessageBoxIcon.Information,MessageBoxDefaultButton.Button1);	
+				}
+				else
+				{
+					MessageBox.Show(Fehler.Message, "Fehler",MessageBoxButtons.OK,MessageBoxIcon.Stop,MessageBoxDefaultButton.Button1);
 				}
 				
 			}

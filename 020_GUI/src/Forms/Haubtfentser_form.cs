@@ -593,7 +593,7 @@ private void InitializeComponent()
 	// intüber10
 	// 
 	this.intüber10.Link = "";
-	this.intüber10.Location = new System.Drawing.Point(10, 440);
+	this.intüber10.Location = new System.Drawing.Point(10, 450);
 	this.intüber10.Name = "intüber10";
 	this.intüber10.Size = new System.Drawing.Size(300, 50);
 	this.intüber10.TabIndex = 9;
@@ -800,7 +800,7 @@ private void InitializeComponent()
 	// intüber9
 	// 
 	this.intüber9.Link = "";
-	this.intüber9.Location = new System.Drawing.Point(10, 390);
+	this.intüber9.Location = new System.Drawing.Point(10, 400);
 	this.intüber9.Name = "intüber9";
 	this.intüber9.Size = new System.Drawing.Size(300, 50);
 	this.intüber9.TabIndex = 8;

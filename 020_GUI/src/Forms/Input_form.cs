@@ -80,6 +80,7 @@ namespace GUI.Forms
             this.OK_but.Name = "OK_but";
             this.OK_but.TabIndex = 0;
             this.OK_but.Text = "OK";
+            this.OK_but.Click += new System.EventHandler(this.OK_butClick);
             // 
             // label1
             // 
@@ -109,6 +110,12 @@ namespace GUI.Forms
         private void TextBox1TextChanged(object sender, System.EventArgs e)
         {
 
+        }
+
+        private void OK_butClick(object sender, System.EventArgs e)
+        {
+            // Ends ShowDialog with OK; the form is not disposed.
+            this.DialogResult = DialogResult.OK;
         }
 
         /// <summary>

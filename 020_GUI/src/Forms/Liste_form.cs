@@ -105,9 +105,8 @@ namespace GUI.Forms
 			}
 			else
 			{
-				// The list type is repeated in the closing tag, e.g. "1" gives [list=1] ...
-				// [/list=1].
-				Text_str="[list="+puffer+"]"+System.Environment.NewLine+epuffer+"[/list="+puffer+"]";
+				// The list type stands only in the opening tag, e.g. "1" gives [list=1] ... [/list].
+				Text_str="[list="+puffer+"]"+System.Environment.NewLine+epuffer+"[/list]";
 			}
 			this.DialogResult=DialogResult.OK;
 		}

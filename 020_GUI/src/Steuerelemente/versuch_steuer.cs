@@ -48,6 +48,7 @@ namespace GUI.Steuerelemente
 			this.Text_lab.Size = new System.Drawing.Size(250, 50);
 			this.Text_lab.TabIndex = 2;
 			this.Text_lab.TextAlign = System.Drawing.ContentAlignment.MiddleLeft;
+			this.Text_lab.Click += new System.EventHandler(this.Text_labClick);
 			// 
 			// checkBox1
 			// 
