@@ -168,14 +168,12 @@ namespace Logik
 				
 
 
-					//Datei schließen
-					reader.Close();
-
 				}
 				catch
 				{}
 				finally
 				{
+					//Datei schließen, auch wenn eine Zeile kein Wahrheitswert war
 					if(reader != null) reader.Close();
 				}
 				

@@ -48,15 +48,19 @@ namespace Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server
 		/// </summary>
 		private System.ComponentModel.Container components = null;
 
+		/// <summary>
+		/// The token report, written by the constructor and shown by ViewTokenForm_Load; the
+		/// user's temp folder is writable without administrator rights.
+		/// </summary>
+		private static readonly string TokenFile = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "temp.html");
+
 		public ViewTokenForm(int tokenHandle)
 		{
 			InitializeComponent();
 
             TokDumpSrvLib.ITokDump tok = new TokDumpSrvLib.TokDumpClass();
 		    string cad = tok.TokenDump((uint) TOKDUMP_OPTIONS.TDO_ALL); 
-            // This path must match the one in ViewTokenForm_Load, or the browser shows a different
-            // or missing file. The user's temp folder is writable without administrator rights.
-            System.IO.StreamWriter sr = new System.IO.StreamWriter( System.IO.Path.Combine(System.IO.Path.GetTempPath(), "temp.html") );
+            System.IO.StreamWriter sr = new System.IO.StreamWriter( TokenFile );
 			sr.Write(cad);
 			sr.Close();
 				
@@ -130,7 +134,7 @@ namespace Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server
 			// are passed as placeholders.
 			Object navflags = 0, navTargetF = "", postd = "", hdrs = "";
 			
-			string navTarget = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "temp.html");
+			string navTarget = TokenFile;
 			webToken.Navigate(navTarget, ref navflags, ref navTargetF, ref postd, ref hdrs); 
 		}
 
