@@ -473,7 +473,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=13");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				// Encoding.Default is the system ANSI code page, used both for reading the
 				// response and, in Beitrag_Speichern, for reading anz.txt.
@@ -493,7 +493,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=37");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Wünsche und Kritik.xml");
@@ -512,7 +512,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=23");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//C#.xml");
@@ -532,7 +532,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=60");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Sicherheit.xml");
@@ -551,7 +551,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=24");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Windows Forms.xml");
@@ -570,7 +570,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=28");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//ASP.NET.xml");
@@ -589,7 +589,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=29");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//ADO.NET.xml");
@@ -608,7 +608,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=25");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//DirectX.xml");
@@ -627,7 +627,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=59");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Enterprise-Entwicklung.xml");
@@ -646,7 +646,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=50");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Integrierte Entwicklungsumgebungen.xml");
@@ -665,7 +665,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=62");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Frameworks.xml");
@@ -684,7 +684,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=46");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Webserver.xml");
@@ -705,7 +705,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=63");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Werkzeuge.xml");
@@ -724,7 +724,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=57");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Projekte.xml");
@@ -743,7 +743,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=33");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//Sonstiges.xml");
@@ -761,7 +761,7 @@ namespace Logik
 				Uri Seite = new Uri("http://www.torlenix.de/wbb2/rdffeed.php?id=67");
 
 				WebRequest Anfrage = WebRequest.Create(Seite);
-				WebResponse Antwort = (WebResponse) Anfrage.GetResponse();
+				WebResponse Antwort = Anfrage.GetResponse();
 
 				StreamReader reader = new StreamReader(Antwort.GetResponseStream(),Encoding.Default);
 				StreamWriter writer = new StreamWriter(Ordner + "//Torlenix//.NET Komponentensammlung.xml");

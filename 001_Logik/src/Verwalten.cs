@@ -65,7 +65,7 @@ namespace Logik
             {
                           
             
-                if (Zeile.Length > 11 && Zeile.Length > 11)
+                if (Zeile.Length > 11)
                 {
                     c = Zeile.Substring(0, 8);
                     if (c == "\t\t<link>" && a>9)
@@ -100,7 +100,7 @@ namespace Logik
             {
 
 
-                if (Zeile.Length > 11 && Zeile.Length > 11)
+                if (Zeile.Length > 11)
                 {
                     c = Zeile.Substring(0, 8);
                     if (c == "\t\t<link>" && a > 9)
@@ -174,13 +174,13 @@ namespace Logik
 
             string Pfad = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "/Torlenix/" + Thema + "/" + a + ".html";
                 
-              string Pfad2= Pfad; ;
+              string Pfad2= Pfad;
                 string Datei = Pfad;
                 string d = "";
-                Uri WebAddressNo2 = new Uri(Addresse);
-                WebRequest TfisRequest2 = System.Net.WebRequest.Create(WebAddressNo2);
-                WebResponse TfisResponse2 = TfisRequest2.GetResponse();
-                StreamReader ResponseReader2 = new StreamReader(TfisResponse2.GetResponseStream());
+                Uri Webadresse = new Uri(Addresse);
+                WebRequest Anfrage = System.Net.WebRequest.Create(Webadresse);
+                WebResponse Antwort = Anfrage.GetResponse();
+                StreamReader AntwortLeser = new StreamReader(Antwort.GetResponseStream());
                 StreamWriter Schreiben3 = new StreamWriter(Pfad + "p");
                 bool Script = false;
                 bool EndScript = false;
@@ -202,7 +202,7 @@ namespace Logik
 
                 b = 0;
 
-                while ((d = ResponseReader2.ReadLine()) != null)
+                while ((d = AntwortLeser.ReadLine()) != null)
                 {
 
                     if (EndScript)
@@ -303,7 +303,7 @@ namespace Logik
                 }
                 
                 Schreiben3.Close();
-                ResponseReader2.Close();
+                AntwortLeser.Close();
 
 
                 StreamReader lesen2 = new StreamReader(Datei + "p");
@@ -362,13 +362,13 @@ namespace Logik
             string Pfad = Environment.GetFolderPath(System.Environment.SpecialFolder.Personal) + "/Torlenix/" + Thema + "/" + a + "-" + Convert.ToString(Seite) + ".html";
 
 
-            string Pfad2 = Pfad; ;
+            string Pfad2 = Pfad;
             string Datei = Pfad;
             string d = "";
-            Uri WebAddressNo2 = new Uri(Addresse);
-            WebRequest TfisRequest2 = System.Net.WebRequest.Create(WebAddressNo2);
-            WebResponse TfisResponse2 = TfisRequest2.GetResponse();
-            StreamReader ResponseReader2 = new StreamReader(TfisResponse2.GetResponseStream());
+            Uri Webadresse = new Uri(Addresse);
+            WebRequest Anfrage = System.Net.WebRequest.Create(Webadresse);
+            WebResponse Antwort = Anfrage.GetResponse();
+            StreamReader AntwortLeser = new StreamReader(Antwort.GetResponseStream());
             StreamWriter Schreiben3 = new StreamWriter(Pfad + "p");
             bool Script = false;
             bool EndScript = false;
@@ -390,7 +390,7 @@ namespace Logik
 
 
 
-            while ((d = ResponseReader2.ReadLine()) != null)
+            while ((d = AntwortLeser.ReadLine()) != null)
             {
 
                 if (EndScript)
@@ -492,7 +492,7 @@ namespace Logik
 
             //schreibe alles in ersten Pfad zum lesen
             Schreiben3.Close();
-            ResponseReader2.Close();
+            AntwortLeser.Close();
 
 
             StreamReader lesen2 = new StreamReader(Datei + "p");

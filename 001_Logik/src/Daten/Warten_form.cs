@@ -2,8 +2,6 @@ using System;
 using System.Windows.Forms;
 using System.Drawing;
 
-using Logik.Daten;
-
 
 
 namespace Logik.Daten{
