@@ -99,13 +99,12 @@ namespace nsHTMLBrowserFramework.nsConfig
 				return null;
 			}
 
-			string lCleanValue = AValue;
-			string[] lCleanValueParts = lCleanValue.Split(new char[] { ',' });
+			string[] lCleanValueParts = AValue.Split(new char[] { ',' });
 			ArrayList lValues = new ArrayList();
 
-			foreach (string clCleanValuePart in lCleanValueParts)
+			foreach (string iCleanValuePart in lCleanValueParts)
 			{
-				byte lValue = byte.Parse(clCleanValuePart, NumberStyles.HexNumber);
+				byte lValue = byte.Parse(iCleanValuePart, NumberStyles.HexNumber);
 				lValues.Add(lValue);
 			}
 
@@ -192,7 +191,7 @@ namespace nsHTMLBrowserFramework.nsConfig
 				}
 				try
 				{
-					RegistryKey lRegistryKey = lRegistryCurrentUser.CreateSubKey((string) ASubKey);
+					RegistryKey lRegistryKey = lRegistryCurrentUser.CreateSubKey(ASubKey);
 					if (lRegistryKey == null)
 					{
 						return null;
@@ -206,7 +205,7 @@ namespace nsHTMLBrowserFramework.nsConfig
 			}
 			catch
 			{
-			};
+			}
 
 			return null;
 		}

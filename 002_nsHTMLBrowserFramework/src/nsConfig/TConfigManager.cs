@@ -155,8 +155,7 @@ namespace nsHTMLBrowserFramework.nsConfig
 
 				try
 				{
-					TConfigData lConfigData = new TConfigData(lHTTPStream);
-					return lConfigData;
+					return new TConfigData(lHTTPStream);
 				}
 				finally
 				{
@@ -178,8 +177,7 @@ namespace nsHTMLBrowserFramework.nsConfig
 				Stream lFileStream = File.OpenRead(lFilePath);
 				try
 				{
-					TConfigData lConfigData = new TConfigData(lFileStream);
-					return lConfigData;
+					return new TConfigData(lFileStream);
 				}
 				finally
 				{

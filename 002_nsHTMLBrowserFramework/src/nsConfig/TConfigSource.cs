@@ -57,12 +57,12 @@ namespace nsHTMLBrowserFramework.nsConfig
 			return (TConfigSource[]) lConfigSourceList.ToArray(typeof(TConfigSource));
 		}
 
-		public override string  ToString()
+		public override string ToString()
 		{
 			if (IsUrl)
 			{
-				// E.g. base C:\Cfg with version 1.1 gives
-				// C:\Cfg\HTML.Browser.Framework\1.1\HTMLBrowserFramework.config. A trailing
+				// E.g. base http://host/Cfg with version 1.1 gives
+				// http://host/Cfg/HTML.Browser.Framework/1.1/HTMLBrowserFramework.config. A trailing
 				// separator on Base is kept, which doubles it.
 				return this.Base + "/" + this.Framework + "/" + this.Version + "/" + this.FileName;
 			}
