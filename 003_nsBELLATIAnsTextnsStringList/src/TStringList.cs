@@ -37,7 +37,7 @@ namespace nsBELLATIA.nsText.nsStringList
 			{
 				// Steht kein "=" oder nur ein "=" ganz vorne, soll die ganze Zeile in der 'StringList'
 				// stehen.
-				return ALine  ;
+				return ALine;
 			}
 			else
 			{
@@ -157,7 +157,7 @@ namespace nsBELLATIA.nsText.nsStringList
 
 			// ArrayList.Insert accepts AIndex from 0 to Count inclusive and throws
 			// ArgumentOutOfRangeException outside that range.
-			_alStringList.Insert(AIndex, new string(ALine.ToCharArray ()));
+			_alStringList.Insert(AIndex, new string(ALine.ToCharArray()));
 		}
 
 		/// <summary>
@@ -228,7 +228,7 @@ namespace nsBELLATIA.nsText.nsStringList
 			sValue = Item(AIndex);
 			
 			// Passing an index outside the list throws in Item before GetName is reached.
-			return GetName(sValue );
+			return GetName(sValue);
 		}
 
 		/// <summary>
