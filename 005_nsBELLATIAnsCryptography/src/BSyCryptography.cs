@@ -7,7 +7,7 @@ using System.Text;
 namespace nsBELLATIA.nsCryptography
 {
   /// <summary>
-  /// TCompressCryptography обеспечивает поддержку методов компрессии/декомпрессии.
+  /// TCompressCryptography stellt Methoden zum Packen und Entpacken von Daten bereit.
   /// </summary>
   public class TCompressCryptography
   {
