@@ -1,7 +1,7 @@
 /*
  * Shows a report of the current security token in an embedded web browser. The constructor asks
- * the COM TokDump object for an HTML report with every section flag set and writes it to a file at
- * the root of the current drive. The Load handler later navigates the browser to that same path,
+ * the COM TokDump object for an HTML report with every section flag set and writes it to a file in
+ * the temp folder. The Load handler later navigates the browser to that same path,
  * so the file must exist before the form loads.
  */
 using System;
@@ -59,10 +59,10 @@ namespace Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server
 			InitializeComponent();
 
             TokDumpSrvLib.ITokDump tok = new TokDumpSrvLib.TokDumpClass();
-		    string cad = tok.TokenDump((uint) TOKDUMP_OPTIONS.TDO_ALL); 
-            System.IO.StreamWriter sr = new System.IO.StreamWriter( TokenFile );
-			sr.Write(cad);
-			sr.Close();
+		    string report = tok.TokenDump((uint) TOKDUMP_OPTIONS.TDO_ALL); 
+            System.IO.StreamWriter writer = new System.IO.StreamWriter( TokenFile );
+			writer.Write(report);
+			writer.Close();
 				
 		}
 
@@ -134,8 +134,7 @@ namespace Microsoft.Samples.Security.SSPI.Sample.ControlPanel.Server
 			// are passed as placeholders.
 			Object navflags = 0, navTargetF = "", postd = "", hdrs = "";
 			
-			string navTarget = TokenFile;
-			webToken.Navigate(navTarget, ref navflags, ref navTargetF, ref postd, ref hdrs); 
+			webToken.Navigate(TokenFile, ref navflags, ref navTargetF, ref postd, ref hdrs); 
 		}
 
 		private void btnClose_Click(object sender, System.EventArgs e)
