@@ -316,22 +316,22 @@ if(ARequestParams != null)
 {
     for(int iCnt = 0; iCnt < ARequestParams.Length; iCnt++)
     {
-        String mySttr = ARequestParams[iCnt];
+        String myName = ARequestParams[iCnt];
         String myParam = string.Empty;
 
         // Name, Value sind durch '=' zu trennen
-        int iPos = mySttr.IndexOf("=");
+        int iPos = myName.IndexOf("=");
         // Splits at the first '=' only and trims both halves, so " a = b=c " gives the name "a"
         // and the value "b=c". Without an '=' the whole string becomes the name and the value is
         // empty.
         if(iPos > -1)
         {
-            myParam = mySttr.Substring(iPos + 1).Trim();
-            mySttr = mySttr.Substring(0, iPos).Trim();
+            myParam = myName.Substring(iPos + 1).Trim();
+            myName = myName.Substring(0, iPos).Trim();
         }
 
         myMultiPart.WriteLine(sBoundaryData);
-        myMultiPart.WriteLine(@"Content-Disposition: form-data; name=" + '"' + HttpUtility.UrlEncode(mySttr) + '"');
+        myMultiPart.WriteLine(@"Content-Disposition: form-data; name=" + '"' + HttpUtility.UrlEncode(myName) + '"');
         myMultiPart.WriteLine();
         // UrlEncode uses UTF-8, so a value of "b c&d" arrives as "b+c%26d".
         myMultiPart.WriteLine(HttpUtility.UrlEncode(myParam));
@@ -342,7 +342,7 @@ if(ARequestParams != null)
 // Streams schreiben
 if(ARequestData != null)
 {
-    IDictionaryEnumerator IenRq = (IDictionaryEnumerator)ARequestData.GetEnumerator();
+    IDictionaryEnumerator IenRq = ARequestData.GetEnumerator();
     while(IenRq.MoveNext())
     {
         myMultiPart.WriteLine(sBoundaryData);
@@ -369,7 +369,7 @@ if(ARequestData != null)
     }
 }
 
-    myMultiPart.WriteLine(sBoundaryFooter);
+myMultiPart.WriteLine(sBoundaryFooter);
 myMultiPart.Flush();
 
 // Returned at position 0; the caller owns the stream and closes it after sending.
@@ -411,7 +411,7 @@ if(ARequestStream != null)
 // Streams schreiben
 if(ARequestData != null)
 {
-    IDictionaryEnumerator IenRq = (IDictionaryEnumerator)ARequestData.GetEnumerator();
+    IDictionaryEnumerator IenRq = ARequestData.GetEnumerator();
     while(IenRq.MoveNext())
     {
         myMultiPart.WriteLine(sBoundaryData);

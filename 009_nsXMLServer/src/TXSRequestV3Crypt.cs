@@ -36,9 +36,9 @@ public override TXSResponse ProcessRequest()
 if(_bClosed)
     throw new ObjectDisposedException("TXSRequestV3", "TXSRequestV3 wurde bereits geschlossen");
 
- // Only stream requests pass this check. A parameter request, or one with no kind set, throws.
- // Attachments added through AddRequestData are not sent on this path.
- if(_xsrtType == TXSRequestType.xsrtStream)
+// Only stream requests pass this check. A parameter request, or one with no kind set, throws.
+// Attachments added through AddRequestData are not sent on this path.
+if(_xsrtType == TXSRequestType.xsrtStream)
     return(_xsConnection.SendStream(_sXmlStream, _sPublicKeyBuffer, _sPrivateKeyBuffer));
 else
     throw new InvalidOperationException("Der angegebene Request-Type kann nicht verarbeitet werden");

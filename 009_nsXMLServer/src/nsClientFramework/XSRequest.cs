@@ -571,19 +571,19 @@ namespace nsXMLServer.nsClientFramework
 
             try
             {
-                Process[] _processes = Process.GetProcessesByName("XMLServer.ExpressHost");
-                if (_processes == null)
+                Process[] aProcesses = Process.GetProcessesByName("XMLServer.ExpressHost");
+                if (aProcesses == null)
                 {
                     return null;
                 }
-                foreach (Process _ownProzes in _processes)
+                foreach (Process oProcess in aProcesses)
                 {
-                    if (_ownProzes.MainModule != null)
+                    if (oProcess.MainModule != null)
                     {
-                        string _oFile = _ownProzes.MainModule.FileName;
-                        if ((_oFile != null) && (_oFile.Trim().ToUpper() == AExpressHostProductFile.ToUpper()))
+                        string sFile = oProcess.MainModule.FileName;
+                        if ((sFile != null) && (sFile.Trim().ToUpper() == AExpressHostProductFile.ToUpper()))
                         {
-                            return _ownProzes;
+                            return oProcess;
                         }
                     }
                 }
@@ -1055,23 +1055,23 @@ namespace nsXMLServer.nsClientFramework
         private string[] GetContentSubHeaderByIndex(int AIndex, string AHeader)
         {
 
-            ArrayList sResult = new ArrayList();
+            ArrayList alResult = new ArrayList();
             string sFormat = "Content-Sub-{0}-";
             string sIndex = string.Format(sFormat, AIndex);
             int iIndexLength = sIndex.Length;
 
             foreach (string s in AHeader.Split('\n'))
             {
-                string isub = s.Trim();
-                int iIndexOf = isub.IndexOf(sIndex);
+                string sLine = s.Trim();
+                int iIndexOf = sLine.IndexOf(sIndex);
                 if (iIndexOf == 0)
                 {
-                    isub = isub.Remove(0, iIndexLength);
-                    sResult.Add(isub);
+                    sLine = sLine.Remove(0, iIndexLength);
+                    alResult.Add(sLine);
                 }
             }
 
-            return ((string[])sResult.ToArray(typeof(string)));
+            return ((string[])alResult.ToArray(typeof(string)));
         }
 
         /// <summary>
