@@ -15,7 +15,6 @@ namespace DotNetServerForComClient {
         /// Reports the time on this computer
         /// </summary>
         public string GetTime(bool ShowSeconds) {
-            bool bTrue = true;
             // Names the assembly that holds this code, so ToString gives its display name with
             // version, culture and public key token.
             System.Reflection.AssemblyName myAssemblyName = 
@@ -23,7 +22,7 @@ namespace DotNetServerForComClient {
             string strGetTime;
             // True selects the current culture's long time pattern, which carries seconds; false
             // selects its short pattern.
-            if (ShowSeconds == bTrue)
+            if (ShowSeconds)
                 strGetTime = ".NET server, assembly name =" + myAssemblyName.ToString() + 
                     " Time is:" +
                                  Microsoft.VisualBasic.DateAndTime.Now.ToLongTimeString();
