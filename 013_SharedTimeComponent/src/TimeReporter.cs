@@ -19,20 +19,20 @@ namespace SharedTimeComponent
 		public string GetTime(bool ShowSeconds)
 		{
 			string strReturn;
-			System.Reflection.AssemblyName strName;
+			System.Reflection.AssemblyName assemblyName;
 		
 			// Reads the version of the assembly containing this class, not that of the calling
 			// program.
-			strName = System.Reflection.Assembly.GetExecutingAssembly().GetName();
+			assemblyName = System.Reflection.Assembly.GetExecutingAssembly().GetName();
 			if(ShowSeconds==true)
 			{
-				strReturn = "Shared example version " + strName.Version.ToString() + " Time is:" + DateAndTime.Now.ToLongTimeString();
+				strReturn = "Shared example version " + assemblyName.Version.ToString() + " Time is:" + DateAndTime.Now.ToLongTimeString();
 
 			}
 			else
 			{
 				// Short time format leaves out the seconds.
-				strReturn = "Shared example version " + strName.Version.ToString() + " Time is:" + DateAndTime.Now.ToShortTimeString();
+				strReturn = "Shared example version " + assemblyName.Version.ToString() + " Time is:" + DateAndTime.Now.ToShortTimeString();
 		
 			}
 
