@@ -21,12 +21,8 @@ namespace TimeComponentNS
       // and with seconds if the Showsecond parameter is true 
       public string GetTime(bool ShowSeconds)
       {
-         // Comparing against this constant is the same as testing ShowSeconds directly, so only
-         // true selects the long format.
-         const bool TRUE = true;
-         
          //if Showseconds parameter is true
-         if (ShowSeconds == TRUE)
+         if (ShowSeconds)
          {
             //return the time in long format
             //with seconds
