@@ -68,7 +68,7 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
          }   
       }
           
-      private byte[] ReadBytes( )
+      private byte[] ReadBytes()
       {
          byte[] baLen = new byte[4];
          for (int j = 0; j < 4; j++)
@@ -76,15 +76,15 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
             baLen[j] = Marshal.ReadByte(_ipMMFView, _iOffsetBufferLen + j);
          }
          // The length is read in machine byte order, as BitConverter wrote it.
-         Int32 icLen = BitConverter.ToInt32(baLen, 0) ;
+         Int32 iLen = BitConverter.ToInt32(baLen, 0);
          // A length outside 0 to 5,242,870 is rejected before any data byte is read.
-         if (icLen < 0 || icLen > _uiChannelSize - _iOffsetBufferData)
+         if (iLen < 0 || iLen > _uiChannelSize - _iOffsetBufferData)
          {
             throw new Exception("Ungültige Pufferlänge im Channel");
          }
 
-         byte[] baBuffer = new byte[icLen];
-         for (int j = 0; j < icLen; j++)
+         byte[] baBuffer = new byte[iLen];
+         for (int j = 0; j < iLen; j++)
          {
             baBuffer[j] = Marshal.ReadByte(_ipMMFView, _iOffsetBufferData + j);
          }
@@ -147,8 +147,8 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
               {
                   _ipMMF = TMMFWin32.CreateFileMapping(IntPtr.Zero,                      //  hFile       (0 = virtuelle Datei im Speicher)
                                                            (IntPtr)0,                     //  lpAttributes
-                                                           (uint)0x04,                    //  flProtect   (0x04 = PAGE_READWRITE);
-                                                           (UInt32)0,                     //  dwMaximumSizeHigh
+                                                           0x04,                          //  flProtect   (0x04 = PAGE_READWRITE);
+                                                           0,                             //  dwMaximumSizeHigh
                                                            _uiChannelSize,                    //  dwMaximumSizeLow
                                                            _sName);
               }
@@ -181,10 +181,10 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
               }
 
           }
-          catch (Exception e9)
+          catch (Exception e)
           {
               Close();
-              throw new Exception("Fehler in MMF-Create", e9);
+              throw new Exception("Fehler in MMF-Create", e);
           }
       }
 
@@ -237,9 +237,9 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
                }
 
             }
-            catch (Exception e10)
+            catch (Exception e)
             {
-               throw new Exception("Fehler in MMF-Close", e10);
+               throw new Exception("Fehler in MMF-Close", e);
             }
          }  //<---
 
@@ -272,8 +272,7 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
             WaitForRead();
             try
             {
-               Byte[] baValue = ReadBytes();
-               return baValue;    
+               return ReadBytes();
             }
             finally
             {

@@ -101,16 +101,16 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
             }
             // BitConverter uses the machine's byte order, matching how SetStateWrite stored the
             // length.
-            Int32 icLen = BitConverter.ToInt32(baLen, 0) ;
+            Int32 iLen = BitConverter.ToInt32(baLen, 0);
             // A length outside 0 to 5,242,870 means the header does not hold a valid chunk;
             // throwing here keeps the copy loop from reading past the mapped view.
-            if (icLen < 0 || icLen > _uiChannelSize - _iOffsetBufferData)
+            if (iLen < 0 || iLen > _uiChannelSize - _iOffsetBufferData)
             {
                 throw new Exception("Ungültige Pufferlänge im Channel");
             }
 
-            byte[] baBuffer = new byte[icLen];
-            for (int j = 0; j < icLen; j++)
+            byte[] baBuffer = new byte[iLen];
+            for (int j = 0; j < iLen; j++)
             {
                 baBuffer[j] = Marshal.ReadByte(_ipMMFView, _iOffsetBufferData + j);
             }
@@ -174,8 +174,8 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
                 {
                    _ipMMF = TMMFWin32.CreateFileMapping(IntPtr.Zero,                      //  hFile       (0 = virtuelle Datei im Speicher)
                                                             (IntPtr)0,                     //  lpAttributes
-                                                            (uint)0x04,                    //  flProtect   (0x04 = PAGE_READWRITE);
-                                                            (UInt32)0,                     //  dwMaximumSizeHigh
+                                                            0x04,                          //  flProtect   (0x04 = PAGE_READWRITE);
+                                                            0,                             //  dwMaximumSizeHigh
                                                             _uiChannelSize,                    //  dwMaximumSizeLow
                                                             _sName);
                 }
@@ -208,10 +208,10 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
                 }
 
             }
-            catch (Exception e11)
+            catch (Exception e)
             {
                Close();
-               throw new Exception("Fehler in MMF-Create", e11);
+               throw new Exception("Fehler in MMF-Create", e);
             }
          }
 
@@ -263,9 +263,9 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
                   _ipMMF = IntPtr.Zero;
                }
             }
-            catch (Exception e12)
+            catch (Exception e)
             {
-               throw new Exception("Fehler in MMF-Close", e12);
+               throw new Exception("Fehler in MMF-Close", e);
             }
          }  //<---
 

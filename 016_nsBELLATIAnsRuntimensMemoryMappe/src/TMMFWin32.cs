@@ -20,11 +20,6 @@ namespace nsBELLATIA.nsRuntime.nsMemoryMappedFile
           /// </summary>
           internal const UInt32 FILE_MAP_ALL_ACCESS = 0xF001F;
 
-          /// <summary>
-          /// CharSet.Unicode binds the name arguments to the wide-character entry points, and
-          /// SetLastError keeps the Win32 error code available through Marshal.GetLastWin32Error
-          /// after a failure.
-          /// </summary>
           // This machine has no kernel32: a named file mapping is a file of that name in the
           // shared-memory folder, and every process that opens the name maps the same file. The
           // name's backslashes are left out, as Mono's process start drops them from arguments.
