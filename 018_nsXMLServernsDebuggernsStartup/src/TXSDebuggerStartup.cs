@@ -86,14 +86,14 @@ namespace nsXMLServer.nsDebugger.nsStartup
 				// The Name attribute chooses the register call, and the element text is appended
 				// to that prefix. For example, Name XS\VAR\ with text Foo registers XS\VAR\Foo.
 				// Any other name is ignored.
-				if(sKey == "XS\\VAR\\")
-					nsTypes.TXSDebuggerInternal.RegisterVarKey("XS\\VAR\\" + xe.InnerText);
-				else if(sKey == "XS\\THREAD\\")
-					nsTypes.TXSDebuggerInternal.RegisterThreadKey("XS\\THREAD\\" + xe.InnerText);
-				else if(sKey == "XS\\OBJ\\")
-					nsTypes.TXSDebuggerInternal.RegisterObjKey("XS\\OBJ\\" + xe.InnerText);
-				else if(sKey == "XS\\BRK\\")
-					nsTypes.TXSDebuggerInternal.RegisterBreakpointKey("XS\\BRK\\" + xe.InnerText);
+				if(sKey == nsTypes.TXSDebuggerInternal.cVAR_BASE)
+					nsTypes.TXSDebuggerInternal.RegisterVarKey(nsTypes.TXSDebuggerInternal.cVAR_BASE + xe.InnerText);
+				else if(sKey == nsTypes.TXSDebuggerInternal.cTHREAD_BASE)
+					nsTypes.TXSDebuggerInternal.RegisterThreadKey(nsTypes.TXSDebuggerInternal.cTHREAD_BASE + xe.InnerText);
+				else if(sKey == nsTypes.TXSDebuggerInternal.cOBJ_BASE)
+					nsTypes.TXSDebuggerInternal.RegisterObjKey(nsTypes.TXSDebuggerInternal.cOBJ_BASE + xe.InnerText);
+				else if(sKey == nsTypes.TXSDebuggerInternal.cBREAKPOINT_BASE)
+					nsTypes.TXSDebuggerInternal.RegisterBreakpointKey(nsTypes.TXSDebuggerInternal.cBREAKPOINT_BASE + xe.InnerText);
 			}
 		}
 		#endregion //utility functions
@@ -120,7 +120,7 @@ namespace nsXMLServer.nsDebugger.nsStartup
 				RegisterKeys();
 
 				if(_bDebuggerMonitor)
-					nsTypes.TXSDebuggerInternal.Breakpoint("XS\\BRK\\XSServer\\Start\\*");
+					nsTypes.TXSDebuggerInternal.Breakpoint(nsTypes.TXSDebuggerInternal.cBRK_Start);
 
 				return true;
 			}
