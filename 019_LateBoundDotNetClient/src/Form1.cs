@@ -9,7 +9,6 @@ using System.Drawing;
 using System.ComponentModel;
 using System.Diagnostics;
 using System.Windows.Forms;
-using System.Runtime.CompilerServices;
 using System.Threading;
 
 namespace LateBoundDotNetClient
@@ -45,94 +44,11 @@ namespace LateBoundDotNetClient
 			}
 		}
 
-		private Label _label2;
-
-		private Label label2
-		{
-			get { return _label2; }
-			set
-			{
-				if (_label2 != null)
-				{
-				}
-				_label2 = value;
-				if (_label2 != null)
-				{
-				}
-			}
-		}
-
-		private TextBox _textBox1;
-
-		private TextBox textBox1
-		{
-			get { return _textBox1; }
-			set
-			{
-				if (_textBox1 != null)
-				{
-				}
-				_textBox1 = value;
-				if (_textBox1 != null)
-				{
-				}
-			}
-		}
-
-		private Button _button1;
-
-		private Button button1
-		{
-			get { return _button1; }
-			set
-			{
-				// The handler is removed from the old button before it is added to the new one.
-				// This keeps button1_Click subscribed once, to whichever Button was assigned last.
-				if (_button1 != null)
-				{
-					_button1.Click -= button1_Click;
-				}
-				_button1 = value;
-				if (_button1 != null)
-				{
-					_button1.Click += button1_Click;
-				}
-			}
-		}
-
-		private Label _label1;
-
-		private Label label1
-		{
-			get { return _label1; }
-			set
-			{
-				if (_label1 != null)
-				{
-				}
-				_label1 = value;
-				if (_label1 != null)
-				{
-				}
-			}
-		}
-
-		private CheckBox _checkBox1;
-
-		private CheckBox checkBox1
-		{
-			get { return _checkBox1; }
-			set
-			{
-				if (_checkBox1 != null)
-				{
-				}
-				_checkBox1 = value;
-				if (_checkBox1 != null)
-				{
-				}
-			}
-		}
+		private Label label2;
+		private TextBox textBox1;
+		private Button button1;
+		private Label label1;
+		private CheckBox checkBox1;
 		//Required by the Windows Form Designer
 		private Container components;
 
@@ -171,6 +87,7 @@ namespace LateBoundDotNetClient
 			this.button1.Name = "button1";
 			this.button1.TabIndex = 3;
 			this.button1.Text = "Get Time";
+			this.button1.Click += new EventHandler(this.button1_Click);
 			//
 			//checkBox1
 			//
@@ -204,12 +121,12 @@ namespace LateBoundDotNetClient
 			object obj;
 			// CreateObject makes the class whose ProgID fits; an unregistered ProgID makes it throw
 			// "Cannot create ActiveX component".
-			obj = RuntimeHelpers.GetObjectValue(Microsoft.VisualBasic.Interaction.CreateObject(textBox1.Text, ""));
+			obj = Microsoft.VisualBasic.Interaction.CreateObject(textBox1.Text, "");
 			var type = obj.GetType();
 			object[] parameters = {checkBox1.Checked};
 			// The method is bound by name only at run time, so any return value is shown through
 			// ToString.
-			label2.Text = type.InvokeMember("GetTimeFromCom", System.Reflection.BindingFlags.InvokeMethod, null, RuntimeHelpers.GetObjectValue(obj), parameters).ToString();
+			label2.Text = type.InvokeMember("GetTimeFromCom", System.Reflection.BindingFlags.InvokeMethod, null, obj, parameters).ToString();
 		}
 	}
 }

@@ -127,12 +127,12 @@ debugger: DeInit
         {
             var form = new LateBoundDotNetClient.Form1();
             form.Show();
-            Get<CheckBox>(form, "_checkBox1").Checked = true;
+            Get<CheckBox>(form, "checkBox1").Checked = true;
             Click(form, "button1_Click");
-            Label label = Get<Label>(form, "_label2");
+            Label label = Get<Label>(form, "label2");
             Equal("Time = " + DateTime.Now.ToLongTimeString(), label.Text);
             Equal(true, TextRenderer.MeasureText(label.Text, label.Font).Width <= label.Width);
-            Get<TextBox>(form, "_textBox1").Text = "Unbekannt.Class1";
+            Get<TextBox>(form, "textBox1").Text = "Unbekannt.Class1";
             Throws<Exception>(() => Click(form, "button1_Click"));
             form.Close();
         });
