@@ -1,7 +1,7 @@
 /*
- * Wraps a named mutex (here a lock file, as this machine has no Win32) so a caller can tell whether it is first to create that name. Enter
- * creates the mutex with initial ownership and returns false if creation fails or the name already
- * exists. Leave releases the handle that Enter stored.
+ * Wraps a named mutex (here a lock file, as this machine has no Win32) so a caller can tell whether
+ * it is first to create that name. Enter creates the mutex with initial ownership and returns false
+ * if creation fails or the name already exists. Leave releases the handle that Enter stored.
  */
 using System;
 using System.Runtime.InteropServices;
@@ -22,10 +22,6 @@ namespace nsXMLServer.nsExpressHost
         private string _sMutexName = "";
         private IntPtr _ipMutex = IntPtr.Zero;
 
-        /// <summary>
-        /// SetLastError = true lets Enter read the CreateMutex error code through
-        /// Marshal.GetLastWin32Error.
-        /// </summary>
         // This machine has no kernel32: the named mutex is a lock file that only one process can
         // hold locked. A name that is already held gives no handle, which Enter reports as taken.
         private static System.Collections.Generic.Dictionary<IntPtr, System.IO.FileStream> _locks = new System.Collections.Generic.Dictionary<IntPtr, System.IO.FileStream>();
