@@ -158,7 +158,7 @@ namespace nsXMLServer.nsClientFramework
 
             if (_xsrtType == TXSRequestType.xsrtStream)
             {
-                return _xsConnection.SendStream(_sXmlStream, (Hashtable)null);
+                return _xsConnection.SendStream(_sXmlStream, null);
             }
 
             throw new InvalidOperationException("Der angegebene Request-Type kann nicht verarbeitet werden");
